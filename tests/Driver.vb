@@ -61,6 +61,17 @@ Public Class Driver
         Return path
     End Function
 
+    ''' <summary>Writes a mono WAV at 8000 Hz whose first half is loud and second half silent.</summary>
+    Public Function MakeWave(name As String, seconds As Double) As String
+        Dim path As String = IO.Path.Combine(Folder, name)
+        Using writer As New NAudio.Wave.WaveFileWriter(path, New NAudio.Wave.WaveFormat(8000, 16, 1))
+            For i As Integer = 0 To CInt(8000 * seconds) - 1
+                writer.WriteSample(If(i < 4000 * seconds, CSng(0.9 * Math.Sin(i / 4.0)), 0F))
+            Next
+        End Using
+        Return path
+    End Function
+
     ''' <summary>Expands the tree from the drive root down to path, as a user opens folder after folder.</summary>
     Public Function Reach(tree As TreeView, path As String) As TreeNode
         Dim node As TreeNode = tree.Nodes("/")

@@ -103,6 +103,23 @@ Public Class FolderJobTests
     End Sub
 
     <Fact>
+    Public Sub MoveRefusesAMissingDestinationAndDropsAVanishedOne()
+        MakeFile(Folder, "a.txt")
+        Dim gone As String = MakeFolder("gone")
+        Run(Sub()
+                Open(Folder)
+                SelectFiles("a.txt")
+                Assert.Equal("Select a destination on the right!", Answer(Sub() KeyUp("fileList_KeyUp", Form.fileList, Keys.Enter)))
+                Form.dstTree.SelectedNode = Reach(Form.dstTree, gone)
+                IO.Directory.Delete(gone)
+                Assert.Equal("Destination does not exist!", Answer(Sub() KeyUp("fileList_KeyUp", Form.fileList, Keys.Enter)))
+                Assert.False(Reach(Form.dstTree, Folder).Nodes.ContainsKey(gone))
+                Assert.Equal({"a.txt"}, Listed())
+            End Sub)
+        Assert.True(IO.File.Exists(IO.Path.Combine(Folder, "a.txt")))
+    End Sub
+
+    <Fact>
     Public Sub DeleteRemovesTheSelectedFilesAndSelectsTheNext()
         MakeFile(Folder, "a.txt")
         MakeFile(Folder, "b.txt")
@@ -158,6 +175,22 @@ Public Class FolderJobTests
                 Assert.Equal({"b.txt"}, Listed())
             End Sub)
         Assert.Equal({"b.txt"}, IO.Directory.GetFiles(Folder).Select(AddressOf IO.Path.GetFileName))
+    End Sub
+
+    <Fact>
+    Public Sub RenamingAFileToATakenNameIsRefused()
+        MakeFile(Folder, "a.txt")
+        MakeFile(Folder, "b.txt")
+        Run(Sub()
+                Open(Folder)
+                SelectFiles("a.txt")
+                Raise(Form, "fileList_MouseClick", Form.fileList, New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0))
+                Dim e As New LabelEditEventArgs(0, "b.txt")
+                Assert.Contains("exists", Answer(Sub() Raise(Form, "fileList_AfterLabelEdit", Form.fileList, e)))
+                Assert.True(e.CancelEdit)
+                Assert.Equal({"a.txt", "b.txt"}, Listed())
+            End Sub)
+        Assert.Equal("a.txt", IO.File.ReadAllText(IO.Path.Combine(Folder, "a.txt")))
     End Sub
 
     <Fact>
