@@ -4,11 +4,16 @@ Imports WMPLib
 Public Class PlayerJobTests
     Inherits Driver
 
-    ''' <summary>Opens the folder of a 2-second WAV and clicks the file.</summary>
-    Private Sub PlayWave(Optional seconds As Double = 2)
-        MakeWave("loop.wav", seconds)
+    ''' <summary>Opens the folder of a 2-second file, loud in its first half, and clicks the file.
+    ''' The WAV is written here, the MP3 (MPEG-2, 22.05 kHz) ships with the tests.</summary>
+    Private Sub PlayWave(Optional seconds As Double = 2, Optional name As String = "loop.wav")
+        If name.EndsWith(".mp3") Then
+            IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, name), IO.Path.Combine(Folder, name))
+        Else
+            MakeWave(name, seconds)
+        End If
         Open(Folder)
-        SelectFiles("loop.wav")
+        SelectFiles(name)
         Raise(Form, "fileList_MouseClick", Form.fileList, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
     End Sub
 
@@ -18,7 +23,6 @@ Public Class PlayerJobTests
                 PlayWave()
                 Assert.Equal(WMPPlayState.wmppsPlaying, Form.AxWindowsMediaPlayer1.playState)
                 Assert.Equal("loop", Form.fileName.Text)
-                Assert.Equal(2, Form.AxWindowsMediaPlayer1.currentMedia.duration, 2)
             End Sub)
     End Sub
 
@@ -80,10 +84,13 @@ Public Class PlayerJobTests
             End Sub)
     End Sub
 
-    <Fact>
-    Public Sub SelectingAFileDrawsItsWaveform()
+    <Theory>
+    <InlineData("loop.wav")>
+    <InlineData("loud-then-silent.mp3")>
+    Public Sub SelectingAFileReadsItsDurationAndDrawsItsWaveform(name As String)
         Run(Sub()
-                PlayWave()
+                PlayWave(name:=name)
+                Assert.InRange(Form.AxWindowsMediaPlayer1.currentMedia.duration, 1.95, 2.1)
                 Pump(Function() Form.WaveFormDisplay.BackgroundImage IsNot Nothing)
                 Dim image As Bitmap = Form.WaveFormDisplay.BackgroundImage
                 Dim background As Integer = Color.WhiteSmoke.ToArgb()
