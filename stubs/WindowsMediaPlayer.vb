@@ -147,6 +147,11 @@ Namespace AxWMPLib
             Return TimeSpan.FromSeconds(Math.Floor(seconds)).ToString("mm\:ss")
         End Function
 
+        Protected Overrides Sub Dispose(disposing As Boolean)
+            If disposing Then EndTimer.Dispose()
+            MyBase.Dispose(disposing)
+        End Sub
+
         Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
         End Sub
 
