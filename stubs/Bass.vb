@@ -2,7 +2,6 @@
 ' Un4seen.Bass.Misc), which no package registry serves. Only what Form1 calls is here: BASS_Init
 ' makes decoding possible, and WaveForm reads a file through AudioFile (NAudio.Core and NLayer) into
 ' one peak a frame and draws them. Nothing is played and no licence key is checked.
-Imports System.Drawing
 
 Namespace Un4seen.Bass
     Public Enum BASSInit

@@ -37,17 +37,17 @@ Public Class Driver
     Public Sub Run(body As Action)
         Dim failure As Exception = Nothing
         UIThread.Send(Sub()
-                      Try
-                          Form = Global.Sample_Manager.My.Forms.Form1
-                          Form.Show()
-                          Pump()
-                          body()
-                      Catch ex As Exception
-                          failure = ex
-                      Finally
-                          Form.Close()
-                      End Try
-                  End Sub, Nothing)
+                          Try
+                              Form = Global.Sample_Manager.My.Forms.Form1
+                              Form.Show()
+                              Pump()
+                              body()
+                          Catch ex As Exception
+                              failure = ex
+                          Finally
+                              Form.Close()
+                          End Try
+                      End Sub, Nothing)
         If failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw()
     End Sub
 
