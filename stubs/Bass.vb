@@ -149,11 +149,13 @@ Namespace Un4seen.Bass.Misc
             Using g As Graphics = Graphics.FromImage(bitmap), envelope As New Pen(ColorLeftEnvelope)
                 g.Clear(ColorBackground)
                 If highQuality Then g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
-                Dim fill As Brush = New SolidBrush(ColorLeft)
+                Dim fill As Brush
                 If DrawGradient Then
                     Dim gradient As New Drawing2D.LinearGradientBrush(New Rectangle(0, 0, width, height), ColorBackground, ColorLeft, Drawing2D.LinearGradientMode.Vertical)
                     gradient.SetBlendTriangularShape(0.5F)
                     fill = gradient
+                Else
+                    fill = New SolidBrush(ColorLeft)
                 End If
                 Dim frames As Integer = frameEnd - frameStart + 1
                 For x As Integer = 0 To width - 1

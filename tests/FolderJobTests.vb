@@ -43,6 +43,13 @@ Public Class FolderJobTests
             End Sub)
     End Sub
 
+    ''' <summary>Lists source, chooses target on the right and selects the named files.</summary>
+    Private Sub ChooseFiles(source As String, target As String, ParamArray names As String())
+        Open(source)
+        Form.dstTree.SelectedNode = Reach(Form.dstTree, target)
+        SelectFiles(names)
+    End Sub
+
     <Fact>
     Public Sub EnterMovesTheSelectedFilesAndAppendsZeroToATakenName()
         Dim source As String = MakeFolder("src"), target As String = MakeFolder("dst")
@@ -51,9 +58,7 @@ Public Class FolderJobTests
         MakeFile(source, "c.txt")
         IO.File.WriteAllText(IO.Path.Combine(target, "a.txt"), "taken")
         Run(Sub()
-                Open(source)
-                Form.dstTree.SelectedNode = Reach(Form.dstTree, target)
-                SelectFiles("a.txt", "b.txt")
+                ChooseFiles(source, target, "a.txt", "b.txt")
                 KeyUp("fileList_KeyUp", Form.fileList, Keys.Enter)
                 Assert.Equal({"c.txt"}, Listed())
                 AwaitWork()
@@ -69,9 +74,7 @@ Public Class FolderJobTests
         Dim source As String = MakeFolder("src"), target As String = MakeFolder("dst")
         MakeFile(source, "a.txt")
         Run(Sub()
-                Open(source)
-                Form.dstTree.SelectedNode = Reach(Form.dstTree, target)
-                SelectFiles("a.txt")
+                ChooseFiles(source, target, "a.txt")
                 KeyUp("fileList_KeyUp", Form.fileList, Keys.Control Or Keys.Enter)
                 Assert.Equal({"a.txt"}, Listed())
                 AwaitWork()
@@ -87,9 +90,7 @@ Public Class FolderJobTests
         Dim source As String = MakeFolder("src"), target As String = MakeFolder("dst")
         MakeFile(source, "a.txt")
         Run(Sub()
-                Open(source)
-                Form.dstTree.SelectedNode = Reach(Form.dstTree, target)
-                SelectFiles("a.txt")
+                ChooseFiles(source, target, "a.txt")
                 KeyPress(Form, "dstTree_KeyPress", Form.dstTree, Chr(Keys.Enter))
                 AwaitWork()
                 Assert.Empty(Listed())
