@@ -11,6 +11,7 @@ Public Class Form1
     Public Class WorkItem
         Public Property SourcePath As String
         Public Property DestinationPath As String
+        Public Property CopyMode As Boolean
     End Class
 
     ''' <summary>
@@ -25,8 +26,8 @@ Public Class Form1
     ''' </summary>
     Dim OperationPending As Boolean
     ''' <summary>
-    ''' Chooses copy or move in Worker_DoWork, and in undoMove chooses between deleting the copies
-    ''' and moving the files back.
+    ''' Chooses copy or move for the next batch. moveFiles stores it in each WorkItem, from which
+    ''' Worker_DoWork copies or moves and undoMove deletes the copies or moves the files back.
     ''' </summary>
     Dim CopyMode As Boolean
     ''' <summary>
@@ -236,13 +237,16 @@ Public Class Form1
             Dim oldFilePath As String = (fileList.Items.Item(LastSelIndex).Tag)
             ' RenameFile also takes a bare name, so the new Tag is built from the old folder.
             Dim newFilePath As String = System.IO.Path.GetDirectoryName(oldFilePath) & "\" & e.Label
+            Dim tries As Integer = 0
             Do
                 Try
                     My.Computer.FileSystem.RenameFile(oldFilePath, e.Label)
                     fileList.Items.Item(LastSelIndex).Tag = newFilePath
                     fileList.Items.Item(LastSelIndex).Text = e.Label
                 Catch ee As IO.IOException
-                    If ee.Message.Contains("access") Then
+                    If ee.Message.Contains("access") And tries < 10 Then
+                        tries += 1
+                        Threading.Thread.Sleep(100)
                         Continue Do
                     ElseIf ee.Message.Contains("exists") Then
                         MsgBox(ee.Message, MsgBoxStyle.Critical)
@@ -479,7 +483,7 @@ Public Class Form1
             frmProgress.prgBar.Maximum = 1
             For Each job In JobQ
                 Try
-                    If CopyMode Then
+                    If job.CopyMode Then
                         File.Delete(job.DestinationPath)
                     Else
                         File.Move(job.DestinationPath, job.SourcePath)
@@ -513,6 +517,10 @@ Public Class Form1
     End Sub
 
     Public Sub moveFiles(DestinationFolder As String)
+        ' A move or copy still running keeps its files and its undo list.
+        If Worker.IsBusy Then
+            Exit Sub
+        End If
         If (fileList.SelectedItems.Count > 0) Then
             If Not Directory.Exists(DestinationFolder) Then
                 MsgBox("Destination does not exist!", MsgBoxStyle.Exclamation)
@@ -542,7 +550,7 @@ Public Class Form1
                             ' copy mode they stay.
                             item.Remove()
                         End If
-                        JobQ.Add(New WorkItem() With {.SourcePath = sourcepath, .DestinationPath = destinationpath})
+                        JobQ.Add(New WorkItem() With {.SourcePath = sourcepath, .DestinationPath = destinationpath, .CopyMode = CopyMode})
                     End If
                 Next
                 If fileList.Items.Count Then
@@ -568,9 +576,10 @@ Public Class Form1
     Private Sub Worker_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles Worker.DoWork
         Dim i As Integer = 0
         For Each job In JobQ
+            Dim tries As Integer = 0
             Do
                 Try
-                    If CopyMode Then
+                    If job.CopyMode Then
                         File.Copy(job.SourcePath, job.DestinationPath)
                     Else
                         File.Move(job.SourcePath, job.DestinationPath)
@@ -585,7 +594,9 @@ Public Class Form1
                         ' back in the job, so undoMove acts on the file that was actually written.
                         job.DestinationPath = folder & "\" & baseName & "0" & ext
                         Continue Do
-                    ElseIf ex1.Message.Contains("access") Then
+                    ElseIf ex1.Message.Contains("access") And tries < 10 Then
+                        tries += 1
+                        Threading.Thread.Sleep(100)
                         Continue Do
                     Else
                         MsgBox(ex1.Message, MsgBoxStyle.Critical)

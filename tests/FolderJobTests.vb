@@ -89,14 +89,20 @@ Public Class FolderJobTests
     Public Sub CtrlZUndoesTheLastMoveOnlyOnce()
         Dim source As String = MakeFolder("src"), target As String = MakeFolder("dst")
         MakeFile(source, "a.txt")
+        MakeFile(source, "b.txt")
         Run(Sub()
                 ChooseFiles(source, target, "a.txt")
                 KeyPress(Form, "dstTree_KeyPress", Form.dstTree, Chr(Keys.Enter))
+                ' Enter while the move runs starts nothing: b.txt, selected now, stays.
+                KeyPress(Form, "dstTree_KeyPress", Form.dstTree, Chr(Keys.Enter))
                 AwaitWork()
-                Assert.Empty(Listed())
+                Assert.Equal({"b.txt"}, Listed())
+                ' A Ctrl+Enter that copies nothing leaves the undo of the move as it is.
+                Form.dstTree.SelectedNode = Nothing
+                Assert.Equal("Select a destination on the right!", Answer(Sub() KeyUp("fileList_KeyUp", Form.fileList, Keys.Control Or Keys.Enter)))
                 Assert.Equal("Undid the last move!", Answer(Sub() KeyUp("fileList_KeyUp", Form.fileList, Keys.Control Or Keys.Z)))
-                Assert.Equal({"a.txt"}, Listed())
-                Assert.True(Form.fileList.Items(0).Selected)
+                Assert.Equal({"a.txt", "b.txt"}, Listed())
+                Assert.Equal("a.txt", Form.fileList.SelectedItems(0).Text)
                 Assert.Equal("Nothing to undo!", Answer(Sub() KeyUp("fileList_KeyUp", Form.fileList, Keys.Control Or Keys.Z)))
             End Sub)
         Assert.True(IO.File.Exists(IO.Path.Combine(source, "a.txt")))
