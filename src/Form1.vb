@@ -182,6 +182,11 @@ Public Class Form1
                 My.Computer.FileSystem.RenameDirectory(oldFolder, e.Label)
                 e.Node.Text = e.Label
                 e.Node.Tag = newFolder
+                ' The subfolders are listed again, two levels as BeforeExpand does, for their new paths.
+                populateChildNodes(e.Node)
+                For Each childnode In e.Node.Nodes
+                    populateChildNodes(childnode)
+                Next
                 populateFiles(newFolder)
             Catch ex As Exception
                 MsgBox(ex.Message, MsgBoxStyle.Critical)
@@ -210,7 +215,7 @@ Public Class Form1
         ' Root nodes are drives and are never offered for renaming.
         If e.Button = Windows.Forms.MouseButtons.Right And Not IsNothing(e.Node.Parent) Then
             srcTree.LabelEdit = True
-            srcTree.SelectedNode.BeginEdit()
+            e.Node.BeginEdit()
         End If
     End Sub
 

@@ -155,18 +155,19 @@ Public Class FolderJobTests
 
     <Fact>
     Public Sub RightClickRenamesAFolder()
-        Dim old As String = MakeFolder("old")
-        MakeFile(old, "a.txt")
+        Dim old As String = IO.Path.Combine(Folder, "old")
+        MakeFile(MakeFolder("old", "inner"), "a.txt")
         Run(Sub()
-                Open(old)
-                Dim node As TreeNode = Form.srcTree.SelectedNode
+                Open(Folder)
+                Dim node As TreeNode = Reach(Form.srcTree, old)
                 Raise(Form, "srcTree_NodeMouseClick", Form.srcTree, New TreeNodeMouseClickEventArgs(node, MouseButtons.Right, 1, 0, 0))
-                Assert.True(Form.srcTree.LabelEdit)
+                Assert.True(node.IsEditing)
                 Raise(Form, "srcTree_AfterLabelEdit", Form.srcTree, New NodeLabelEditEventArgs(node, "new"))
                 Assert.Equal("new", node.Text)
+                Assert.Null(Answer(Sub() Form.srcTree.SelectedNode = node.Nodes(0)))
                 Assert.Equal({"a.txt"}, Listed())
             End Sub)
-        Assert.True(IO.File.Exists(IO.Path.Combine(Folder, "new", "a.txt")))
+        Assert.True(IO.File.Exists(IO.Path.Combine(Folder, "new", "inner", "a.txt")))
         Assert.False(IO.Directory.Exists(old))
     End Sub
 
