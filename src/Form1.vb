@@ -325,10 +325,14 @@ Public Class Form1
                 OperationPending = True
                 releaseCurrentFile(False)
                 Dim LastSelIndex As Integer = fileList.SelectedItems(0).Index
-                For Each Item As ListViewItem In fileList.SelectedItems
-                    Item.Remove()
-                    My.Computer.FileSystem.DeleteFile(Item.Tag.ToString, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
-                Next
+                Try
+                    For Each Item As ListViewItem In fileList.SelectedItems
+                        Item.Remove()
+                        My.Computer.FileSystem.DeleteFile(Item.Tag.ToString, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
+                    Next
+                Catch ex As Exception
+                    MsgBox(ex.Message, MsgBoxStyle.Critical)
+                End Try
                 OperationPending = False
                 fileList.Enabled = True
                 fileList.Refresh()
@@ -650,9 +654,13 @@ Public Class Form1
                 releaseCurrentFile(True)
                 Me.AxWindowsMediaPlayer1.currentPlaylist.clear()
                 WaveFormDisplay.BackgroundImage = Nothing
-                My.Computer.FileSystem.DeleteDirectory(srcTree.SelectedNode.Tag.ToString, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
-                srcTree.SelectedNode.Remove()
-                populateFiles(srcTree.SelectedNode.Tag.ToString)
+                Try
+                    My.Computer.FileSystem.DeleteDirectory(srcTree.SelectedNode.Tag.ToString, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
+                    srcTree.SelectedNode.Remove()
+                    populateFiles(srcTree.SelectedNode.Tag.ToString)
+                Catch ex As Exception
+                    MsgBox(ex.Message, MsgBoxStyle.Critical)
+                End Try
                 srcTree.Enabled = True
                 srcTree.Refresh()
             End If
