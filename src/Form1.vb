@@ -420,7 +420,7 @@ Public Class Form1
     End Sub
 
     Public Sub playFile(FilePath As String)
-        Dim ext As String = Path.GetExtension(FilePath).Replace(".", "")
+        Dim ext As String = Path.GetExtension(FilePath).Replace(".", "").ToLower
         Dim MediaFiles() As String = {"wav", "mp3", "mid", "aiff", "wma", "m4a"}
         If MediaFiles.Contains(ext) Then
             AxWindowsMediaPlayer1.settings.autoStart = True

@@ -20,9 +20,9 @@ Public Class PlayerJobTests
     <Fact>
     Public Sub ClickingAFilePlaysItAndShowsItsName()
         Run(Sub()
-                PlayWave()
+                PlayWave(name:="LOOP.WAV")
                 Assert.Equal(WMPPlayState.wmppsPlaying, Form.AxWindowsMediaPlayer1.playState)
-                Assert.Equal("loop", Form.fileName.Text)
+                Assert.Equal("LOOP", Form.fileName.Text)
             End Sub)
     End Sub
 
