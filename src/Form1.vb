@@ -702,8 +702,8 @@ Public Class Form1
     End Sub
 
     Private Sub timer_Tick(sender As System.Object, e As System.EventArgs) Handles timer.Tick
-        If (AxWindowsMediaPlayer1.playState = WMPLib.WMPPlayState.wmppsPlaying Or 2) And Not IsNothing(AxWindowsMediaPlayer1.currentMedia) Then
-            If AxWindowsMediaPlayer1.Ctlcontrols.currentPosition > 0 < AxWindowsMediaPlayer1.currentMedia.duration Then
+        If (AxWindowsMediaPlayer1.playState = WMPLib.WMPPlayState.wmppsPlaying Or AxWindowsMediaPlayer1.playState = WMPLib.WMPPlayState.wmppsPaused) And Not IsNothing(AxWindowsMediaPlayer1.currentMedia) Then
+            If AxWindowsMediaPlayer1.Ctlcontrols.currentPosition > 0 And AxWindowsMediaPlayer1.Ctlcontrols.currentPosition < AxWindowsMediaPlayer1.currentMedia.duration Then
                 ' The inverse mapping: 2 s into an 8-second file puts the cursor at 2 / 8 × 493 ≈
                 ' 123 pixels.
                 moveCursor(AxWindowsMediaPlayer1.Ctlcontrols.currentPosition / AxWindowsMediaPlayer1.currentMedia.duration * WaveFormDisplay.Width)
