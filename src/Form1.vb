@@ -239,7 +239,7 @@ Public Class Form1
             fileList.Enabled = False
             fileList.Refresh()
             releaseCurrentFile(False)
-            Dim oldFilePath As String = (fileList.Items.Item(LastSelIndex).Tag)
+            Dim oldFilePath As String = fileList.Items.Item(LastSelIndex).Tag
             ' RenameFile also takes a bare name, so the new Tag is built from the old folder.
             Dim newFilePath As String = System.IO.Path.GetDirectoryName(oldFilePath) & "\" & e.Label
             Dim tries As Integer = 0
@@ -368,7 +368,7 @@ Public Class Form1
                     MsgBox("Select a destination on the right!", MsgBoxStyle.Information)
                 End If
             End If
-        ElseIf e.KeyCode() = Keys.Space Then
+        ElseIf e.KeyCode = Keys.Space Then
             If LastSelTrack <> CurrentFile Then
                 playLastSelectedTrack()
             Else
@@ -457,7 +457,7 @@ Public Class Form1
         ' Ctrl+Enter arrives as a line feed, Chr(10), and Ctrl+F as Chr(6), which is how copy and
         ' search are told apart from a plain Enter here.
         If e.KeyChar = Chr(Keys.Enter) Then
-            e.Handled() = True
+            e.Handled = True
             If fileList.SelectedItems.Count > 0 Then
                 CopyMode = False
                 If Not IsNothing(dstTree.SelectedNode) Then
@@ -467,7 +467,7 @@ Public Class Form1
                 End If
             End If
         ElseIf e.KeyChar = Chr(Keys.LineFeed) Then
-            e.Handled() = True
+            e.Handled = True
             If fileList.SelectedItems.Count > 0 Then
                 CopyMode = True
                 If Not IsNothing(dstTree.SelectedNode) Then
@@ -477,7 +477,7 @@ Public Class Form1
                 End If
             End If
         ElseIf e.KeyChar = Chr(6) Then
-            e.Handled() = True
+            e.Handled = True
             searchFiles()
         End If
     End Sub
@@ -726,7 +726,7 @@ Public Class Form1
 
     Private Sub srcTree_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles srcTree.KeyPress
         If e.KeyChar = Chr(Keys.Enter) Then
-            e.Handled() = True
+            e.Handled = True
             If Not IsNothing(srcTree.SelectedNode) Then
                 frmNewFolder.Show()
                 ' The new-folder dialog opens just under the selected node, in screen coordinates.
@@ -734,7 +734,7 @@ Public Class Form1
                 frmNewFolder.folderName.Focus()
             End If
         ElseIf e.KeyChar = Chr(6) Then
-            e.Handled() = True
+            e.Handled = True
             searchFiles()
         End If
     End Sub

@@ -5,7 +5,7 @@ Public Class frmNewFolder
     ''' </summary>
     Private Sub folderName_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles folderName.KeyPress
         If e.KeyChar = Chr(Keys.Enter) Then
-            e.Handled() = True
+            e.Handled = True
             If Not String.IsNullOrEmpty(folderName.Text) Then
                 Dim parentNode As TreeNode = Form1.srcTree.SelectedNode
                 Try
@@ -19,7 +19,7 @@ Public Class frmNewFolder
             folderName.Clear()
             Me.Hide()
         ElseIf e.KeyChar = Chr(Keys.Escape) Then
-            e.Handled() = True
+            e.Handled = True
             folderName.Clear()
             Me.Hide()
         End If

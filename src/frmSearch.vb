@@ -5,7 +5,7 @@ Public Class frmSearch
     ''' </summary>
     Private Sub tex_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles tex.KeyPress
         If e.KeyChar = Chr(Keys.Enter) Then
-            e.Handled() = True
+            e.Handled = True
             If Not String.IsNullOrEmpty(tex.Text) Then
                 Dim misses As New List(Of ListViewItem)
                 For Each item As ListViewItem In Form1.fileList.Items
@@ -22,7 +22,7 @@ Public Class frmSearch
             Me.Hide()
             Form1.fileList.Focus()
         ElseIf e.KeyChar = Chr(Keys.Escape) Then
-            e.Handled() = True
+            e.Handled = True
             Me.Hide()
         End If
     End Sub
