@@ -716,9 +716,9 @@ Public Class Form1
     End Sub
 
     Private Sub AxWindowsMediaPlayer1_PlayStateChange(sender As System.Object, e As AxWMPLib._WMPOCXEvents_PlayStateChangeEvent) Handles AxWindowsMediaPlayer1.PlayStateChange
-        ' State 1 is wmppsStopped: the cursor timer stops and the cursor returns to the start. A
-        ' click on the waveform restarts both.
-        If e.newState = 1 Then
+        ' When playback stops, the cursor timer stops and the cursor returns to the start. A click
+        ' on the waveform restarts both.
+        If e.newState = WMPLib.WMPPlayState.wmppsStopped Then
             timer.Enabled = False
             moveCursor(0)
         End If
