@@ -513,8 +513,7 @@ Public Class Form1
             ' Items.Find matches item Name, which populateFiles sets to the full path, so the
             ' restored files are selected again.
             For Each job In JobQ
-                Dim lvs As ListViewItem() = fileList.Items.Find(job.SourcePath, False)
-                For Each lv As ListViewItem In lvs
+                For Each lv As ListViewItem In fileList.Items.Find(job.SourcePath, False)
                     lv.Selected = True
                 Next
             Next
