@@ -53,13 +53,13 @@ Public Class Form1
         fileList.Clear()
         Try
             For Each file As String In IO.Directory.GetFiles(Path)
-                Dim x As New ListViewItem
-                With x
+                Dim item As New ListViewItem
+                With item
                     .Name = file
                     .Tag = file
                     .Text = IO.Path.GetFileName(file)
                 End With
-                fileList.Items.Add(x)
+                fileList.Items.Add(item)
             Next
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical)
@@ -72,18 +72,18 @@ Public Class Form1
     ''' are opened. Any exception ends the listing silently, keeping the children added so far.
     ''' </summary>
     Public Sub populateChildNodes(ByRef ParentNode As TreeNode)
-        Dim k As TreeNode
+        Dim node As TreeNode
 
         Try
             ParentNode.Nodes.Clear()
             For Each foundDirectory As String In My.Computer.FileSystem.GetDirectories(ParentNode.Tag.ToString)
-                k = New TreeNode
-                With k
+                node = New TreeNode
+                With node
                     .Name = foundDirectory
                     .Text = (New IO.DirectoryInfo(foundDirectory)).Name
                     .Tag = foundDirectory
                 End With
-                ParentNode.Nodes.Add(k)
+                ParentNode.Nodes.Add(node)
             Next
         Catch ex As Exception
         End Try
@@ -133,7 +133,7 @@ Public Class Form1
 
 
         For Each disk As System.IO.DriveInfo In My.Computer.FileSystem.Drives
-            Dim k As TreeNode
+            Dim node As TreeNode
             Dim FolderName As String
             If disk.IsReady Then
                 If String.IsNullOrEmpty(disk.VolumeLabel) Then
@@ -141,19 +141,19 @@ Public Class Form1
                 Else
                     FolderName = disk.VolumeLabel
                 End If
-                k = New TreeNode
-                With k
+                node = New TreeNode
+                With node
                     .Name = FolderName
                     .Text = FolderName
                     ' Drive roots keep a DirectoryInfo in Tag while folders keep a string. Every
                     ' reader calls Tag.ToString, which yields the path for both.
                     .Tag = disk.RootDirectory
                 End With
-                populateChildNodes(k)
+                populateChildNodes(node)
                 ' A TreeNode can belong to one tree only, so the destination tree gets a clone,
                 ' which also copies the first level of folders just added.
-                dstTree.Nodes.Add(k.Clone)
-                srcTree.Nodes.Add(k)
+                dstTree.Nodes.Add(node.Clone)
+                srcTree.Nodes.Add(node)
             End If
         Next
     End Sub
