@@ -22,6 +22,7 @@ Public Class Driver
         Dim context As Threading.SynchronizationContext = Nothing
         Dim ready As New Threading.ManualResetEvent(False)
         Dim ui As New Threading.Thread(Sub()
+                                           X11.AwaitDisplay()
                                            context = New WindowsFormsSynchronizationContext()
                                            Threading.SynchronizationContext.SetSynchronizationContext(context)
                                            ready.Set()
@@ -149,5 +150,23 @@ Public Class Driver
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If IO.Directory.Exists(Folder) Then IO.Directory.Delete(Folder, True)
+    End Sub
+End Class
+
+''' <summary>
+''' Under load, Mono's WinForms at times failed to open the X display (5 of 30 runs); its type
+''' initializer then fails for good, the UI thread ends and the tests wait for ever. With a
+''' connection opened here first and kept open, it has not failed (0 of 60 runs).
+''' </summary>
+Friend Class X11
+    <Runtime.InteropServices.DllImport("libX11.so.6")>
+    Private Shared Function XOpenDisplay(name As IntPtr) As IntPtr
+    End Function
+
+    Public Shared Sub AwaitDisplay()
+        For tries As Integer = 1 To 50
+            If XOpenDisplay(IntPtr.Zero) <> IntPtr.Zero Then Return
+            Threading.Thread.Sleep(100)
+        Next
     End Sub
 End Class
